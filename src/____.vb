@@ -351,7 +351,7 @@ Public Class パレット
             msg = "条文情報がないので、作成します。" & Chr(13) & "所要時間は通常３分程度です。"
             ' Only an OK result continues. Otherwise Fin skips the rebuild, the load and the
             ' LawCode fill below.
-            If MsgBox(msg, vbSetForeground, "租税法令参照パレット５") <> vbOK Then
+            If MsgBox(msg, vbMsgBoxSetForeground, "租税法令参照パレット５") <> vbOK Then
                 GoTo Fin
             End If
             メンテナンス.Text = "処理中です！"
@@ -384,7 +384,7 @@ Fin:
         Dim msg As String
 
         msg = "前回は、" & ArticleNumbers(0) & "に更新しました。" & Chr(13) & "条文情報を更新しますか？" & Chr(13) & "所要時間は通常３分程度です。"
-        If MsgBox(msg, vbYesNo Or vbSetForeground, "租税法令参照パレット５") = vbYes Then
+        If MsgBox(msg, vbYesNo Or vbMsgBoxSetForeground, "租税法令参照パレット５") = vbYes Then
             メンテナンス.Text = "処理中です！"
             メンテナンス.ForeColor = Color.Black
             メンテナンス.Refresh()
