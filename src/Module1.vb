@@ -31,6 +31,8 @@ Module 主要処理ルーチン
     Public MaxRN As Long = -1
     Public LawData As New MSXML2.DOMDocument60
     Public ProcessUnit As Long = 12
+    ' The law API's base address; the environment variable LAWAPI_URL points it at another server.
+    Public LawApiURL As String = If(Environment.GetEnvironmentVariable("LAWAPI_URL"), "https://laws.e-gov.go.jp/api/1/")
 
     ''' <summary>
     ''' Columns: 0 is the abbreviation, 1 the law ID used in API URLs, and 2 the two-digit code that
@@ -148,7 +150,7 @@ Module 主要処理ルーチン
         Dim zc_node, zc_node2, zc_node3 As MSXML2.IXMLDOMNode
         Dim zc_attr As MSXML2.IXMLDOMAttribute
         zc_xmlhttp = New MSXML2.XMLHTTP60
-        lawDate = "https://laws.e-gov.go.jp/api/1/lawdata/" & ThisLawId
+        lawDate = LawApiURL & "lawdata/" & ThisLawId
         zc_xmlhttp.open("GET", lawDate, False)
         zc_xmlhttp.send()
         zc_doc = New MSXML2.DOMDocument60
@@ -1196,7 +1198,7 @@ Back2:
     Public Async Function ServerAccessAsync(LawNum As String, ArticleNum As String) As Task(Of String)
         Using client As New HttpClient()
             Dim RequestUrl As String
-            RequestUrl = "https://laws.e-gov.go.jp/api/1/articles;lawNum="
+            RequestUrl = LawApiURL & "articles;lawNum="
             RequestUrl = RequestUrl & encodeUTF8(LawNum)
             RequestUrl = RequestUrl & ";article="
             RequestUrl = RequestUrl & encodeUTF8(ArticleNum)
