@@ -446,9 +446,9 @@ Quit3:
 
             If PC >= 1 Then
 
-                ' Walks back from QQ, prepending, and stops after the law's first article, so the
-                ' list never reaches the previous law. PC = 2 adds at most 10 articles.
-                For I As Long = QQ - 1 To QQ - PC * 5 Step -1
+                ' Walks back from QQ, prepending each former neighbour, and stops at the law's first
+                ' article, so the list never reaches the previous law. PC = 2 adds at most 10 articles.
+                For I As Long = QQ To QQ - PC * 5 + 1 Step -1
 
                     XF = InStr(ArticleNumbers(I), "//")
                     CF = Strings.Left(ArticleNumbers(I), XF - 1)
@@ -458,10 +458,10 @@ Quit3:
                     DF = Strings.Mid(ArticleNumbers(I), YF + 2)
                     XD = Strings.InStr(DF, "/")
                     ThruA = Strings.Left(DF, XD - 1)
-                    条文範囲 = FromA & "/" & 条文範囲
                     If FromA = ThruA Then
                         Exit For
                     End If
+                    条文範囲 = ThruA & "/" & 条文範囲
                 Next
 
             End If
@@ -472,8 +472,9 @@ Quit3:
             条文範囲 = 条文範囲 & Strings.Mid(CF, InStr(CF, "/") + 1) & "/"
             If PP >= 1 Then
 
-                ' Stops after the law's last article, whose latter neighbour is itself.
-                For I As Long = QQ + 1 To QQ + PP * 5
+                ' Appends each latter neighbour and stops at the law's last article, whose latter
+                ' neighbour is itself.
+                For I As Long = QQ To QQ + PP * 5 - 1
 
                     XF = InStr(ArticleNumbers(I), "//")
                     CF = Strings.Left(ArticleNumbers(I), XF - 1)
@@ -482,10 +483,10 @@ Quit3:
                     DF = Strings.Mid(ArticleNumbers(I), YF + 2)
                     XD = Strings.InStr(DF, "/")
                     ThruA = Strings.Mid(DF, XD + 1)
-                    条文範囲 = 条文範囲 & CF & "/"
                     If CF = ThruA Then
                         Exit For
                     End If
+                    条文範囲 = 条文範囲 & ThruA & "/"
                 Next
 
             End If
