@@ -27,7 +27,7 @@ Public Class パレット
         CurrentLawCode = Lcode
 
         If 条文モード.Checked Then
-            Dim atext = ServerAccess3(LName, Lnum, Lcode, Anum)
+            Dim atext = If(ParallelProcess, ServerAccess4(LName, Lnum, Lcode, Anum), ServerAccess3(LName, Lnum, Lcode, Anum))
 
             Dim file_num = FreeFile()
             ' The temp file goes next to the last backslash of appPath, e.g. "C:\App\x.exe" →
