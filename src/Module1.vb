@@ -796,7 +796,7 @@ Back2:
         Next
         Dim TargetArNum As String = TargetLawCode & "/" & PackedAN
         Dim IndexFrom As Long = 1
-        Dim IndexThru As Long = MaxRN - 1
+        Dim IndexThru As Long = MaxRN
         Dim INA As Long
 Back2:
         INA = (IndexFrom + IndexThru) \ 2

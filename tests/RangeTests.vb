@@ -21,4 +21,11 @@ Public Class RangeTests
     Sub RangeSelectsArticles(Range As String, Titles As String)
         Assert.Equal(Titles, ArticleTitles(ServerAccess3("所得税法", "昭和四十年法律第三十三号", "340AC0000000033", Range)))
     End Sub
+
+    <Theory>
+    <InlineData("3", "第三条")>
+    <InlineData("99", "第三条")>
+    Sub TheLastLawsLastArticleIsFound(Range As String, Titles As String)
+        Assert.Equal(Titles, ArticleTitles(ServerAccess3("日本国憲法", "昭和二十一年憲法", "321CONSTITUTION", Range)))
+    End Sub
 End Class
