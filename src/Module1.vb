@@ -152,13 +152,19 @@ Module 主要処理ルーチン
         zc_xmlhttp = New MSXML2.XMLHTTP60
         lawDate = LawApiURL & "lawdata/" & ThisLawId
         zc_xmlhttp.open("GET", lawDate, False)
-        zc_xmlhttp.send()
+        ' An unreachable server, an answer that is not the API's XML, and any Result/Code other
+        ' than "0" return Nothing, which makes ArticleNumbersSetUp stop before writing either file.
+        Try
+            zc_xmlhttp.send()
+        Catch
+            ServerAccess2 = Nothing
+            Exit Function
+        End Try
         zc_doc = New MSXML2.DOMDocument60
         zc_doc.async = False
         zc_doc.loadXML(zc_xmlhttp.responseText)
-        ' Any Result/Code other than "0" returns Nothing, which makes ArticleNumbersSetUp stop
-        ' before writing either file.
-        If zc_doc.selectSingleNode("//DataRoot/Result/Code").text <> "0" Then
+        zc_node = zc_doc.selectSingleNode("//DataRoot/Result/Code")
+        If zc_node Is Nothing OrElse zc_node.text <> "0" Then
             ServerAccess2 = Nothing
             Exit Function
         End If
@@ -603,6 +609,7 @@ Back1:
         X = ServerAccess2(LawId, RT(I), LawCode(I, 2), XX)
         If X Is Nothing Then
             MsgBox("Access Error!!")
+            X2stream.Close()
             Exit Sub
         End If
 

@@ -367,6 +367,8 @@ Public Class パレット
 
         '******  ここで条文数量を読み込む
         ArticleNumbersLoad()
+        ' With no index file, after a failed rebuild, nothing was loaded and the fill is skipped.
+        If MaxRN < 0 Then GoTo Fin
 
         ' Drops the first three characters of the newest record, then splits it on "/". The loop
         ' needs at least 22 fields (indices 0–21); fewer raises IndexOutOfRange. Each law's column

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Net
 Imports System.Text
 Imports Xunit
 Imports 租税法令参照パレット５
@@ -42,6 +43,41 @@ Public Class JobTests
         Finally
             LawCode(21, 1) = Saved
             Environment.CurrentDirectory = Here
+        End Try
+    End Sub
+
+    <Fact>
+    Sub StartUpWritesNoFileWhenTheServerFails()
+        Dim Saved = (LawApiURL, MaxRN, Environment.CurrentDirectory)
+        Environment.CurrentDirectory = ScratchFolder()
+        Dim ErrorPages As New HttpListener()
+        ErrorPages.Prefixes.Add("http://127.0.0.1:18079/")
+        ErrorPages.Start()
+        ErrorPages.BeginGetContext(Sub(Request)
+                                       Dim Page = Encoding.UTF8.GetBytes("<html><body>503 Service Unavailable<br></body></html>")
+                                       With ErrorPages.EndGetContext(Request).Response
+                                           .OutputStream.Write(Page, 0, Page.Length)
+                                           .Close()
+                                       End With
+                                   End Sub, Nothing)
+        LawApiURL = "http://127.0.0.1:18079/api/1/"
+        MaxRN = -1
+        Try
+            ' The start-up box, then Access Error!!: first for an error page that is not XML, then
+            ' with no server at all.
+            Using Other As New パレット
+                Assert.Equal(2, Answering(AddressOf Other.Show).Count)
+            End Using
+            ErrorPages.Stop()
+            Using Other As New パレット
+                Assert.Equal(2, Answering(AddressOf Other.Show).Count)
+            End Using
+            Assert.False(File.Exists("ArticleNumbers.csv") OrElse File.Exists("LawData.txt"))
+        Finally
+            ErrorPages.Close()
+            LawApiURL = Saved.LawApiURL
+            MaxRN = Saved.MaxRN
+            Environment.CurrentDirectory = Saved.CurrentDirectory
         End Try
     End Sub
 
