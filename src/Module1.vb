@@ -1095,8 +1095,8 @@ Back2:
 
     ''' <summary>
     ''' Wraps each full-width parenthetical in a smaller font of ModeColor. Parentheses holding only
-    ''' a number, such as "（１）" or "（ｉｉ）", stay normal size. Text from a 「 to the first 」 is copied
-    ''' unchanged, so parentheses inside such quotes are not shrunk.
+    ''' a number, such as "（１）" or "（ｉｉ）", stay normal size. Text from a 「 to the first 」, or to the
+    ''' end when no 」 follows, is copied unchanged, so parentheses inside such quotes are not shrunk.
     ''' </summary>
     Function MakeParenSmaller(mytext As String, ModeColor As String) As String
         Dim NumFlag As Boolean
@@ -1112,6 +1112,7 @@ Back2:
         Dim Couto As Long = InStr(1, mytext, "「")
         If Couto <> 0 And CouteP >= Couto Then
             Couto = InStr(1, mytext, "」")
+            If Couto = 0 Then Couto = Len(mytext)
             MakeParenSmaller = MakeParenSmaller & Mid(mytext, 1, Couto)
             mytext = Mid(mytext, Couto + 1)
             CouteP = InStr(1, mytext, "（")

@@ -32,8 +32,11 @@ Public Class RenderingTests
     <InlineData("（１２条）", "<font size=-1 color=""royalblue"">（１２条）</font>")>
     <InlineData("法人（社団（財団）を含む。）", "法人<font size=-1 color=""royalblue"">（社団（財団）を含む。）</font>")>
     <InlineData("「支払者（法人）」とは（個人）", "「支払者（法人）」とは<font size=-1 color=""royalblue"">（個人）</font>")>
+    <InlineData("「支払者（法人）とは", "「支払者（法人）とは")>
     Sub ParenthesesShrinkButNotNumbersOrQuotes(Text As String, Html As String)
-        Assert.Equal(Html, MakeParenSmaller(Text, "royalblue"))
+        Dim Shrinking = Task.Run(Function() MakeParenSmaller(Text, "royalblue"))
+        Assert.True(Shrinking.Wait(5000), "MakeParenSmaller does not return")
+        Assert.Equal(Html, Shrinking.Result)
     End Sub
 
     <Theory>
