@@ -763,7 +763,7 @@ Back1:
         Next
         Dim TargetArNum As String = TargetLawCode & "/" & TargetCTArNum
         Dim IndexFrom As Long = 1
-        Dim IndexThru As Long = MaxRN - 1
+        Dim IndexThru As Long = MaxRN
         Dim IndexOfNearestAN As Long
 Back2:
         IndexOfNearestAN = (IndexFrom + IndexThru) \ 2

@@ -17,7 +17,7 @@ Public Class パレット
         Dim sw = Stopwatch.StartNew()
 
         ' Any runtime error from here on (fetch, file write, browser launch) jumps to label 38,
-        ' and the sub returns without showing any message.
+        ' where its message is shown.
         On Error GoTo 38
 
         ' Stored before the mode check, so PREV and NEXT reuse this law even if the lookup below
@@ -54,6 +54,7 @@ Public Class パレット
         End If
 38:
         ' Reached both on success and from the error handler.
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbMsgBoxSetForeground, AppTitle)
         Dim msg = Str(Math.Round(sw.Elapsed.TotalMilliseconds)) & "ms"
     End Sub
 
