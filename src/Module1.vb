@@ -142,49 +142,49 @@ Module 主要処理ルーチン
     End Function
 
     Function ServerAccess2(ThisLawId As String, ByRef ProcTime As String, ThisLawCode As String, ByRef ydoc As MSXML2.DOMDocument60) As MSXML2.IXMLDOMNodeList
-        Dim zc_stopwatch As Stopwatch = Stopwatch.StartNew()
-        Dim zc_xmlhttp As MSXML2.XMLHTTP60
-        Dim lawDate As String
-        Dim zc_doc As MSXML2.DOMDocument60
-        Dim zc_nodes As MSXML2.IXMLDOMNodeList
-        Dim zc_node, zc_node2, zc_node3 As MSXML2.IXMLDOMNode
-        Dim zc_attr As MSXML2.IXMLDOMAttribute
-        zc_xmlhttp = New MSXML2.XMLHTTP60
-        lawDate = LawApiURL & "lawdata/" & ThisLawId
-        zc_xmlhttp.open("GET", lawDate, False)
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Dim xmlhttp As MSXML2.XMLHTTP60
+        Dim RequestUrl As String
+        Dim doc As MSXML2.DOMDocument60
+        Dim nodes As MSXML2.IXMLDOMNodeList
+        Dim node, copy, root As MSXML2.IXMLDOMNode
+        Dim attr As MSXML2.IXMLDOMAttribute
+        xmlhttp = New MSXML2.XMLHTTP60
+        RequestUrl = LawApiURL & "lawdata/" & ThisLawId
+        xmlhttp.open("GET", RequestUrl, False)
         ' An unreachable server, an answer that is not the API's XML, and any Result/Code other
         ' than "0" return Nothing, which makes ArticleNumbersSetUp stop before writing either file.
         Try
-            zc_xmlhttp.send()
+            xmlhttp.send()
         Catch
             ServerAccess2 = Nothing
             Exit Function
         End Try
-        zc_doc = New MSXML2.DOMDocument60
-        zc_doc.async = False
-        zc_doc.loadXML(zc_xmlhttp.responseText)
-        zc_node = zc_doc.selectSingleNode("//DataRoot/Result/Code")
-        If zc_node Is Nothing OrElse zc_node.text <> "0" Then
+        doc = New MSXML2.DOMDocument60
+        doc.async = False
+        doc.loadXML(xmlhttp.responseText)
+        node = doc.selectSingleNode("//DataRoot/Result/Code")
+        If node Is Nothing OrElse node.text <> "0" Then
             ServerAccess2 = Nothing
             Exit Function
         End If
         ' Only MainProvision articles are collected; supplementary provisions never reach the
         ' index or LawData.
-        zc_nodes = zc_doc.selectNodes("//DataRoot//LawFullText//MainProvision//Article/ArticleTitle")
-        zc_node3 = ydoc.getElementsByTagName("root")(0)
-        For Each zc_node In zc_nodes
+        nodes = doc.selectNodes("//DataRoot//LawFullText//MainProvision//Article/ArticleTitle")
+        root = ydoc.getElementsByTagName("root")(0)
+        For Each node In nodes
             ' The attribute is set on the source node before importNode, so the deep copy in ydoc
             ' carries it. The value is the two-digit law code, '/', and the packed article number,
             ' the key ServerAccess3 selects by.
-            zc_attr = zc_doc.createAttribute("Article_Id")
-            zc_attr.nodeValue = ThisLawCode & "/" & パレット.KanjiToSuuji(zc_node.text) '文字列であること
-            zc_node.parentNode.attributes.setNamedItem(zc_attr)
-            zc_node2 = ydoc.importNode(zc_node.parentNode, True)
-            zc_node3.appendChild(zc_node2)
+            attr = doc.createAttribute("Article_Id")
+            attr.nodeValue = ThisLawCode & "/" & パレット.KanjiToSuuji(node.text) '文字列であること
+            node.parentNode.attributes.setNamedItem(attr)
+            copy = ydoc.importNode(node.parentNode, True)
+            root.appendChild(copy)
         Next
         ' Str adds a leading space for non-negative numbers, e.g. " 250".
-        ProcTime = Str(Math.Round(zc_stopwatch.Elapsed.TotalMilliseconds))
-        ServerAccess2 = zc_nodes
+        ProcTime = Str(Math.Round(sw.Elapsed.TotalMilliseconds))
+        ServerAccess2 = nodes
     End Function
 
     ''' <summary>
@@ -1100,32 +1100,32 @@ Back2:
     ''' </summary>
     Function MakeParenSmaller(mytext As String, ModeColor As String) As String
         Dim NumFlag As Boolean
-        Dim ParenChar As String = ""
+        Dim Rest As String = ""
         MakeParenSmaller = ""
 Back:
-        Dim CouteP As Long = InStr(1, mytext, "（")
+        Dim ParenPos As Long = InStr(1, mytext, "（")
 Back2:
-        If CouteP = 0 Then
+        If ParenPos = 0 Then
             MakeParenSmaller = MakeParenSmaller & mytext
             Exit Function
         End If
-        Dim Couto As Long = InStr(1, mytext, "「")
-        If Couto <> 0 And CouteP >= Couto Then
-            Couto = InStr(1, mytext, "」")
-            If Couto = 0 Then Couto = Len(mytext)
-            MakeParenSmaller = MakeParenSmaller & Mid(mytext, 1, Couto)
-            mytext = Mid(mytext, Couto + 1)
-            CouteP = InStr(1, mytext, "（")
+        Dim QuotePos As Long = InStr(1, mytext, "「")
+        If QuotePos <> 0 And ParenPos >= QuotePos Then
+            QuotePos = InStr(1, mytext, "」")
+            If QuotePos = 0 Then QuotePos = Len(mytext)
+            MakeParenSmaller = MakeParenSmaller & Mid(mytext, 1, QuotePos)
+            mytext = Mid(mytext, QuotePos + 1)
+            ParenPos = InStr(1, mytext, "（")
             GoTo Back2
         End If
-        Dim ParenText As String = Left(mytext, CouteP - 1)
-        Dim ParenTextAug As String = GetUntilRightParen(Mid(mytext, CouteP + 1), ParenChar, NumFlag)
+        Dim ParenText As String = Left(mytext, ParenPos - 1)
+        Dim ParenTextAug As String = GetUntilRightParen(Mid(mytext, ParenPos + 1), Rest, NumFlag)
         If NumFlag = True Then
             MakeParenSmaller = MakeParenSmaller & ParenText & "（" & ParenTextAug
         Else
             MakeParenSmaller = MakeParenSmaller & ParenText & "<font size=-1 color=""" & ModeColor & """>" & "（" & ParenTextAug & "</font>"
         End If
-        mytext = ParenChar
+        mytext = Rest
         GoTo Back
     End Function
 
@@ -1137,14 +1137,14 @@ Back2:
     Function GetUntilRightParen(mytext As String, ByRef RR As String, ByRef NumFlag As Boolean) As String
         Dim X As String
         GetUntilRightParen = ""
-        Dim ParenChar As String = ""
+        Dim Rest As String = ""
         Dim InnerFlag As Boolean
         NumFlag = False
         Do
             X = Strings.Left(mytext, 1)
             If X = "（" Then
-                GetUntilRightParen = GetUntilRightParen & "（" & GetUntilRightParen(Mid(mytext, 2), ParenChar, InnerFlag)
-                mytext = ParenChar
+                GetUntilRightParen = GetUntilRightParen & "（" & GetUntilRightParen(Mid(mytext, 2), Rest, InnerFlag)
+                mytext = Rest
             ElseIf X = "）" Then
                 GetUntilRightParen = GetUntilRightParen & "）"
                 RR = Strings.Mid(mytext, 2)

@@ -65,29 +65,29 @@ Public Class パレット
     Function ConvertURL(FN As String) As String
         ' ドライブレター
         Dim ppos As Integer
-        Dim PureURL As String
+        Dim DriveLetter As String
         Dim Target As String
-        Dim XakConbertURL As String
+        Dim ConvertedURL As String
 
         ppos = InStr(1, FN, ":")
 
-        PureURL = Mid(FN, 1, ppos)
+        DriveLetter = Mid(FN, 1, ppos)
         Target = Mid(FN, ppos + 1)
 
-        XakConbertURL = "file:///" & PureURL
+        ConvertedURL = "file:///" & DriveLetter
 
         Do While Len(Target) > 0
             If LeftMost(Target) = "\" Then
-                XakConbertURL = XakConbertURL & "/"
+                ConvertedURL = ConvertedURL & "/"
                 Target = Mid(Target, 2)
             Else
-                XakConbertURL = XakConbertURL & LeftMost(Target)
+                ConvertedURL = ConvertedURL & LeftMost(Target)
                 Target = Mid(Target, 2)
             End If
 
         Loop
 
-        ConvertURL = XakConbertURL
+        ConvertURL = ConvertedURL
 
     End Function
 
