@@ -527,9 +527,7 @@ Back0:
         TG = Strings.Left(S, 1)
         ' Only half-width digits count; full-width digits end the number.
         If (TG >= "0" AndAlso TG <= "9") OrElse (TG = "-") Then
-            Dim WW As String
-            WW = Strings.Left(S, 1)
-            SS = SS & WW
+            SS = SS & TG
             S = Strings.Mid(S, 2)
             GoTo Back0
         End If
@@ -793,7 +791,7 @@ Back2:
         End If
     End Function
 
-    Private Function ArticleNumbersFind2(LawId As String, PackedAN As String, ByRef IndexOfNearestAN As String) As Boolean
+    Private Function ArticleNumbersFind2(LawId As String, PackedAN As String, ByRef IndexOfNearestAN As Long) As Boolean
         Dim TargetLawCode As String = "00"
         For I As Long = 0 To 21
             If LawId = LawCode(I, 1) Then

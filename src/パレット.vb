@@ -45,8 +45,7 @@ Public Class パレット
             ' ウィンドウを最前面に
             SetForegroundWindow(IE.HWND)
 
-            Dim URL_ As String = ConvertURL(datFile)
-            IE.Navigate(URL_)
+            IE.Navigate(ConvertURL(datFile))
         Else
             ' Browse mode opens the whole law in Edge; Anum is not used here.
             TargetURL = "https://laws.e-gov.go.jp/law/" & Lcode
@@ -349,10 +348,10 @@ Public Class パレット
         Dim Ks As Long
 
         If Dir(InFile1) = "" Or Dir(InFile2) = "" Then
-            msg = "条文情報がないので、作成します。" & Chr(13) & "所要時間は通常３分程度です。"
+            msg = "条文情報がないので、作成します。" & vbCr & "所要時間は通常３分程度です。"
             ' Only an OK result continues. Otherwise Fin skips the rebuild, the load and the
             ' LawCode fill below.
-            If MsgBox(msg, vbMsgBoxSetForeground, "租税法令参照パレット５") <> vbOK Then
+            If MsgBox(msg, vbMsgBoxSetForeground, AppTitle) <> vbOK Then
                 GoTo Fin
             End If
             メンテナンス.Text = "処理中です！"
@@ -386,8 +385,8 @@ Fin:
     Private Sub メンテナンス_Click(sender As Object, e As EventArgs) Handles メンテナンス.Click
         Dim msg As String
 
-        msg = "前回は、" & ArticleNumbers(0) & "に更新しました。" & Chr(13) & "条文情報を更新しますか？" & Chr(13) & "所要時間は通常３分程度です。"
-        If MsgBox(msg, vbYesNo Or vbMsgBoxSetForeground, "租税法令参照パレット５") = vbYes Then
+        msg = "前回は、" & ArticleNumbers(0) & "に更新しました。" & vbCr & "条文情報を更新しますか？" & vbCr & "所要時間は通常３分程度です。"
+        If MsgBox(msg, vbYesNo Or vbMsgBoxSetForeground, AppTitle) = vbYes Then
             メンテナンス.Text = "処理中です！"
             メンテナンス.ForeColor = Color.Black
             メンテナンス.Refresh()
